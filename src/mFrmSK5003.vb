@@ -9,6 +9,7 @@ Public Class mFrmSK5003
     Private Shift_JIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
     Public mXml画面定義 As XmlData = Nothing
     Private serializer As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(XmlData))
+    Private mcnnMate As New OracleConnection
     Private mcmdMate As New OracleCommand
     '-----------------------------------------------------------------------------
 
@@ -1253,7 +1254,7 @@ Public Class mFrmSK5003
         gdtbMain.Columns("H_UKEI_06").DefaultValue = 0
         gdtbMain.Columns.Add("S_UKEI_06", GetType(Decimal))
         gdtbMain.Columns("S_UKEI_06").DefaultValue = 0
-        gdtbMain.Columns.Add("H_UKEI_05", GetType(Integer))
+        gdtbMain.Columns.Add("H_UKEI_05", GetType(Decimal))
         gdtbMain.Columns("H_UKEI_05").DefaultValue = 0
         gdtbMain.Columns.Add("S_UKEI_05", GetType(Decimal))
         gdtbMain.Columns("S_UKEI_05").DefaultValue = 0
@@ -2148,6 +2149,7 @@ Public Class mFrmSK5003
 
             'メインテーブルＣＬＥＡＲ
             gdtbMain.Clear()
+            mdecRec_Cnt = 0
 
             With gFrmプリント範囲
                 'Ｗｈｅｒｅ

@@ -1,0 +1,103 @@
+-- SK5003 発注予算進行表 のテーブル定義（Oracle 形式、MariaDB の sql_mode=ORACLE で実行）
+-- 日付は yyyyMMdd の NUMBER(8)、金額は NUMBER(15,2)。何度実行しても害はない。
+SET sql_mode=ORACLE;
+
+-- 店舗マスタ
+CREATE TABLE IF NOT EXISTS TENPO (
+    KAISYA   NUMBER(3)    NOT NULL,
+    CD       NUMBER(5)    NOT NULL,
+    NM       VARCHAR2(40),
+    PRIMARY KEY (KAISYA, CD)
+);
+
+-- 部門（アイテム）マスタ
+CREATE TABLE IF NOT EXISTS BUMON (
+    KAISYA   NUMBER(3)    NOT NULL,
+    CD       NUMBER(5)    NOT NULL,
+    NM       VARCHAR2(40),
+    HINKUBN  NUMBER(5),
+    PRIMARY KEY (KAISYA, CD)
+);
+
+-- 名称マスタ（品番区分）
+CREATE TABLE IF NOT EXISTS SNAME (
+    KAISYA   NUMBER(3)    NOT NULL,
+    MAIN     NUMBER(5)    NOT NULL,
+    SUB      NUMBER(5)    NOT NULL,
+    NM       VARCHAR2(40),
+    PRIMARY KEY (KAISYA, MAIN, SUB)
+);
+
+-- 品番マスタ
+CREATE TABLE IF NOT EXISTS HINBAN (
+    KAISYA   NUMBER(3)    NOT NULL,
+    MAKER    NUMBER(7)    NOT NULL,
+    HINBAN   VARCHAR2(20) NOT NULL,
+    HINKUBN1 NUMBER(5),
+    HINKUBN2 NUMBER(5),
+    PRIMARY KEY (KAISYA, MAKER, HINBAN)
+);
+
+-- 発注データ
+CREATE TABLE IF NOT EXISTS HACYU (
+    KAISYA   NUMBER(3)    NOT NULL,
+    TENPO    NUMBER(5),
+    BUMON    NUMBER(5),
+    HINKUBN1 NUMBER(5),
+    HINKUBN2 NUMBER(5),
+    NDATE1   NUMBER(8),
+    KOSU     NUMBER(9),
+    SIKOSU   NUMBER(9),
+    UKIN     NUMBER(15,2),
+    DELDATE  NUMBER(8)    DEFAULT 0
+);
+
+-- 仕入データ
+CREATE TABLE IF NOT EXISTS SITZM (
+    KAISYA   NUMBER(3)    NOT NULL,
+    TENPO    NUMBER(5),
+    BUMON    NUMBER(5),
+    MAKER    NUMBER(7),
+    HINBAN   VARCHAR2(20),
+    S_DATE   NUMBER(8),
+    UKEI     NUMBER(15,2),
+    DELDATE  NUMBER(8)    DEFAULT 0,
+    BGYO     NUMBER(3)    DEFAULT 0,
+    HDENP    NUMBER(10)
+);
+
+-- システムマスタ（HAJIME＝期首月、SIME＝締日）
+CREATE TABLE IF NOT EXISTS SYSTM (
+    KAISYA   NUMBER(3)    NOT NULL,
+    HAJIME   NUMBER(2),
+    SIME     NUMBER(2),
+    PRIMARY KEY (KAISYA)
+);
+
+-- 担当者マスタ
+CREATE TABLE IF NOT EXISTS TANTO (
+    KAISYA   NUMBER(3)    NOT NULL,
+    CD       NUMBER(10)   NOT NULL,
+    NM       VARCHAR2(40),
+    PRIMARY KEY (KAISYA, CD)
+);
+
+-- メッセージマスタ（毎回入れ直す）
+CREATE TABLE IF NOT EXISTS MSG (
+    CD       NUMBER(5)    NOT NULL,
+    NM       VARCHAR2(100),
+    PRIMARY KEY (CD)
+);
+DELETE FROM MSG;
+INSERT INTO MSG (CD, NM) VALUES (17, '入力エラーです。');
+INSERT INTO MSG (CD, NM) VALUES (20, 'ＣＳＶファイルの書込みでエラーが発生しました。');
+INSERT INTO MSG (CD, NM) VALUES (21, '処理を中止しました。');
+INSERT INTO MSG (CD, NM) VALUES (22, 'ＣＳＶファイルが既に存在します。');
+INSERT INTO MSG (CD, NM) VALUES (23, 'ＰＤＦファイルが既に存在します。');
+INSERT INTO MSG (CD, NM) VALUES (26, 'ＣＳＶファイル書込み中です。');
+INSERT INTO MSG (CD, NM) VALUES (27, 'ＣＳＶファイルの書込みが終了しました。');
+INSERT INTO MSG (CD, NM) VALUES (29, 'ＰＤＦファイルの作成が終了しました。');
+INSERT INTO MSG (CD, NM) VALUES (37, '処理中です。しばらくお待ちください。');
+INSERT INTO MSG (CD, NM) VALUES (40, '担当者が見つかりません。');
+INSERT INTO MSG (CD, NM) VALUES (90, '画面定義ファイルが読込めません。');
+COMMIT;

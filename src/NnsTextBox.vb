@@ -1,0 +1,8 @@
+Namespace NnsTextBox
+
+    Public Class NnsTextBox
+        Inherits TextBox
+
+    End Class
+
+End Namespace

@@ -1,0 +1,4 @@
+Public Class mFrmRptPrint
+    Inherits System.Windows.Forms.Form
+
+End Class
