@@ -465,7 +465,7 @@ Public Class mFrmSK5003
                 End With
 
                 objStramRead.Close()
-                Me.Close()
+                End
             End Try
         Else
             ' When the file is missing, the defaults are written to disk first, so later starts
@@ -1602,7 +1602,6 @@ Public Class mFrmSK5003
                     glngIni担当者 = .glngIni担当者
                     .Close()
                     '終了
-                    Me.Close()
 
                 Case 5
 

@@ -31,23 +31,15 @@ Public Class T起動
     End Sub
 
     <Fact>
-    Public Sub 起動_設定ファイルなし_データベース停止はメッセージで終了()
+    Public Sub 起動_設定ファイルなし_データベース停止_読めない画面定義はメッセージで終了()
         File.Delete(mstrINI)
         Assert.Equal("MSG", fnc子プロセス(""))
         File.Copy(Path.ChangeExtension(mstrINI, "org"), mstrINI)
         subIni("Xmlオラクル", "Data Source=localhost:1/sk5003;User Id=sk5003;Password=sk5003")
         Assert.Equal("MSG", fnc子プロセス(""))
-    End Sub
-
-    <Fact>
-    Public Sub 起動_読めない画面定義はメッセージ９０で閉じる()
-        File.WriteAllText(mstrDEF, "<XmlData><Xml店舗>x</Xml店舗></XmlData>")
-        Dim blnRange As Boolean = False
-        subStart(Function()
-                     blnRange = blnRange OrElse fnc範囲表示()
-                     Return fncダイアログ("MessageBoxForm")
-                 End Function)
-        Assert.False(blnRange)
+        File.Copy(Path.ChangeExtension(mstrINI, "org"), mstrINI, True)
+        File.WriteAllText(mstrDEF, "壊れた定義")
+        Assert.Equal("MSG", fnc子プロセス(""))
     End Sub
 
     <Fact>

@@ -2,6 +2,8 @@ Imports System.Threading
 Imports System.Xml.Linq
 Imports MySqlConnector
 
+<Assembly: CollectionBehavior(CollectionBehavior.CollectionPerAssembly)>
+
 'テスト共通：本体の起動と操作、テストデータ、設定ファイル・画面定義ファイル
 Module mdlTest
 
@@ -136,22 +138,31 @@ Module mdlTest
                 gobj日付管理 = New cls日付管理 : gdtbMain = New DataTable : gdtbWork = New DataTable
                 ReDim gudtチェックボックス項目Data(2), gudtラジオボックス項目Data(2), gudtCommandData(5)
 
+                '手順は BeginInvoke で実行する（Tick の中でダイアログを開くとタイマーが止まるため）
                 Dim intI As Integer = 0
-                Dim tmr As New Timer With {.Interval = 100}
+                Dim blnPosted As Boolean = False
+                Dim ctlPost As New Control
+                ctlPost.CreateControl()
+                Dim tmr As New System.Windows.Forms.Timer With {.Interval = 100}
                 AddHandler tmr.Tick,
                     Sub()
-                        If intI >= fncSteps.Length Then Exit Sub
-                        Dim intNo As Integer = intI
-                        intI += 1
-                        Try
-                            If Not fncSteps(intNo)() Then intI = intNo
-                        Catch ex As Exception
-                            excStep = ex
-                            intI = fncSteps.Length
-                            For Each frm As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
-                                frm.Close()
-                            Next
-                        End Try
+                        If intI >= fncSteps.Length OrElse blnPosted Then Exit Sub
+                        blnPosted = True
+                        ctlPost.BeginInvoke(
+                            Sub()
+                                blnPosted = False
+                                Dim intNo As Integer = intI
+                                intI += 1
+                                Try
+                                    If Not fncSteps(intNo)() Then intI = intNo
+                                Catch ex As Exception
+                                    excStep = ex
+                                    intI = fncSteps.Length
+                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
+                                        frm.Close()
+                                    Next
+                                End Try
+                            End Sub)
                     End Sub
                 tmr.Start()
                 mFrmSK5003.Main()
