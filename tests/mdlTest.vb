@@ -186,16 +186,16 @@ Module mdlTest
         Return True
     End Function
 
-    '開いているダイアログ（型名の一部で探す）に OK / キャンセルで答える。開くまで待つ。
+    '開いているダイアログ（型名で探す）に OK / キャンセルで答える。開くまで待つ。
     Public Function fncダイアログ(ByVal strType As String, Optional ByVal blnOK As Boolean = True, Optional ByVal subSet As Action(Of Form) = Nothing) As Boolean
-        Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.GetType.Name.Contains(strType))
+        Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.GetType.Name = strType)
         If frm Is Nothing OrElse Not frm.Visible Then Return False
         If subSet IsNot Nothing Then subSet(frm)
         CType(If(blnOK, frm.AcceptButton, frm.CancelButton), Button).PerformClick()
         Return True
     End Function
 
-    '起動時に開く店舗選択に答える（Optional：選ぶ店舗コード）
+    '起動時に開く店舗選択に答える
     Public Function fnc店舗選択OK() As Boolean
         Return fncダイアログ("Frm店舗選択")
     End Function
