@@ -13,28 +13,10 @@ Public Class clsBumon
 
     Public Function fncBumon_Check() As Boolean
 
-        Dim cmdBumon As New OracleCommand
-        Dim rdrBumon As OracleDataReader
-        Dim strＳＱＬ文 As String = "SELECT NM FROM BUMON WHERE KAISYA = :KAISYA AND CD = :CD"
+        Dim objRow() As Object = mobjcommDB.pfcSQL_Row(mcnnMate, "SELECT NM FROM BUMON WHERE KAISYA = :KAISYA AND CD = :CD", "KAISYA", mintKaisya, "CD", mintCd)
 
-        fncBumon_Check = False
-        mstrBumon_Name = ""
-        Try
-            With cmdBumon
-                .CommandText = strＳＱＬ文
-                .Connection = mcnnMate
-                .Parameters.AddWithValue("KAISYA", mintKaisya)
-                .Parameters.AddWithValue("CD", mintCd)
-            End With
-            rdrBumon = cmdBumon.ExecuteReader()
-            If rdrBumon.Read() Then
-                mstrBumon_Name = rdrBumon.Item("NM").ToString
-                fncBumon_Check = True
-            End If
-            rdrBumon.Close()
-        Catch objException As Exception
-            mobjcommDB.psbログ出力ERR(gstrPGMID, strＳＱＬ文, objException)
-        End Try
+        mstrBumon_Name = If(objRow Is Nothing, "", objRow(0).ToString)
+        Return objRow IsNot Nothing
 
     End Function
 

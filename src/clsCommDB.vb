@@ -109,53 +109,50 @@ Public Class clsCommDB
 
     Public Function pfcGetSysdate() As Boolean
 
-        Dim cmdDate As New OracleCommand
-        Dim rdrDate As OracleDataReader
-        Dim strＳＱＬ文 As String = "SELECT TO_CHAR(SYSDATE,'YYYYMMDD'), TO_CHAR(SYSDATE,'HH24MISS') FROM DUAL"
+        Dim objRow() As Object = pfcSQL_Row(mcnnMate, "SELECT TO_CHAR(SYSDATE,'YYYYMMDD'), TO_CHAR(SYSDATE,'HH24MISS') FROM DUAL")
 
-        pfcGetSysdate = False
-        Try
-            With cmdDate
-                .CommandText = strＳＱＬ文
-                .Connection = mcnnMate
-            End With
-            rdrDate = cmdDate.ExecuteReader()
-            If rdrDate.Read() Then
-                mintSYSDATE = rdrDate.Item(0)
-                mintSYSDATE_Time = rdrDate.Item(1)
-                pfcGetSysdate = True
-            End If
-            rdrDate.Close()
-        Catch objException As Exception
-            psbログ出力ERR(gstrPGMID, strＳＱＬ文, objException)
-        End Try
+        If objRow Is Nothing Then Return False
+        mintSYSDATE = objRow(0)
+        mintSYSDATE_Time = objRow(1)
+        Return True
 
     End Function
 
     Public Function FncGET_MSG(ByVal intFrom As Integer, ByVal intTo As Integer) As Boolean
 
-        Dim cmdMsg As New OracleCommand
-        Dim rdrMsg As OracleDataReader
-        Dim strＳＱＬ文 As String = "SELECT NM FROM MSG WHERE CD BETWEEN :CDFROM AND :CDTO ORDER BY CD"
+        '範囲の先頭のメッセージ
+        Dim objRow() As Object = pfcSQL_Row(mcnnMate, "SELECT NM FROM MSG WHERE CD BETWEEN :CDFROM AND :CDTO ORDER BY CD", "CDFROM", intFrom, "CDTO", intTo)
 
-        FncGET_MSG = False
-        mstrMsg_1 = ""
+        mstrMsg_1 = If(objRow Is Nothing, "", objRow(0).ToString)
+        Return objRow IsNot Nothing
+
+    End Function
+
+    ''' <summary>
+    ''' ＳＱＬの先頭行の値（パラメータは 名前, 値, 名前, 値 …）　行なし・エラーは Nothing
+    ''' </summary>
+    Public Function pfcSQL_Row(ByVal cnnMate As OracleConnection, ByVal strSQL As String, ByVal ParamArray objPara() As Object) As Object()
+
+        Dim cmdSQL As New OracleCommand
+        Dim rdrSQL As OracleDataReader
+
+        pfcSQL_Row = Nothing
         Try
-            With cmdMsg
-                .CommandText = strＳＱＬ文
-                .Connection = mcnnMate
-                .Parameters.AddWithValue("CDFROM", intFrom)
-                .Parameters.AddWithValue("CDTO", intTo)
+            With cmdSQL
+                .CommandText = strSQL
+                .Connection = cnnMate
+                For intI As Integer = 0 To objPara.Length - 1 Step 2
+                    .Parameters.AddWithValue(objPara(intI), objPara(intI + 1))
+                Next
             End With
-            rdrMsg = cmdMsg.ExecuteReader()
-            '先頭のメッセージ
-            If rdrMsg.Read() Then
-                mstrMsg_1 = rdrMsg.Item("NM").ToString
-                FncGET_MSG = True
+            rdrSQL = cmdSQL.ExecuteReader()
+            If rdrSQL.Read() Then
+                ReDim pfcSQL_Row(rdrSQL.FieldCount - 1)
+                rdrSQL.GetValues(pfcSQL_Row)
             End If
-            rdrMsg.Close()
+            rdrSQL.Close()
         Catch objException As Exception
-            psbログ出力ERR(gstrPGMID, strＳＱＬ文, objException)
+            psbログ出力ERR(gstrPGMID, strSQL, objException)
         End Try
 
     End Function

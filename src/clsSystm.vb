@@ -24,29 +24,14 @@ Public Class clsSystm
 
     Public Function fncシステム_get() As Boolean
 
-        Dim cmdSystm As New OracleCommand
-        Dim rdrSystm As OracleDataReader
-        Dim strＳＱＬ文 As String = "SELECT HAJIME, SIME FROM SYSTM WHERE KAISYA = :KAISYA"
+        Dim objRow() As Object = mobjcommDB.pfcSQL_Row(mcnnMate, "SELECT HAJIME, SIME FROM SYSTM WHERE KAISYA = :KAISYA", "KAISYA", mudtSYSTM(0).mintKAISYA)
 
-        fncシステム_get = False
-        Try
-            With cmdSystm
-                .CommandText = strＳＱＬ文
-                .Connection = mcnnMate
-                .Parameters.AddWithValue("KAISYA", mudtSYSTM(0).mintKAISYA)
-            End With
-            rdrSystm = cmdSystm.ExecuteReader()
-            If rdrSystm.Read() Then
-                With mudtSYSTM(0)
-                    .mintHAJIME = rdrSystm.Item("HAJIME")
-                    .mintSIME = rdrSystm.Item("SIME")
-                End With
-                fncシステム_get = True
-            End If
-            rdrSystm.Close()
-        Catch objException As Exception
-            mobjcommDB.psbログ出力ERR(gstrPGMID, strＳＱＬ文, objException)
-        End Try
+        If objRow Is Nothing Then Return False
+        With mudtSYSTM(0)
+            .mintHAJIME = objRow(0)
+            .mintSIME = objRow(1)
+        End With
+        Return True
 
     End Function
 

@@ -13,28 +13,10 @@ Public Class clsTanto
 
     Public Function fncTANTO_Check() As Boolean
 
-        Dim cmdTanto As New OracleCommand
-        Dim rdrTanto As OracleDataReader
-        Dim strＳＱＬ文 As String = "SELECT NM FROM TANTO WHERE KAISYA = :KAISYA AND CD = :CD"
+        Dim objRow() As Object = mobjcommDB.pfcSQL_Row(mcnnMate, "SELECT NM FROM TANTO WHERE KAISYA = :KAISYA AND CD = :CD", "KAISYA", mintKAISYA, "CD", mlngCD)
 
-        fncTANTO_Check = False
-        mstrTANTO_Name = ""
-        Try
-            With cmdTanto
-                .CommandText = strＳＱＬ文
-                .Connection = mcnnMate
-                .Parameters.AddWithValue("KAISYA", mintKAISYA)
-                .Parameters.AddWithValue("CD", mlngCD)
-            End With
-            rdrTanto = cmdTanto.ExecuteReader()
-            If rdrTanto.Read() Then
-                mstrTANTO_Name = rdrTanto.Item("NM").ToString
-                fncTANTO_Check = True
-            End If
-            rdrTanto.Close()
-        Catch objException As Exception
-            mobjcommDB.psbログ出力ERR(gstrPGMID, strＳＱＬ文, objException)
-        End Try
+        mstrTANTO_Name = If(objRow Is Nothing, "", objRow(0).ToString)
+        Return objRow IsNot Nothing
 
     End Function
 

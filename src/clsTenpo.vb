@@ -13,28 +13,10 @@ Public Class clsTenpo
 
     Public Function fncTENPO_Check() As Boolean
 
-        Dim cmdTenpo As New OracleCommand
-        Dim rdrTenpo As OracleDataReader
-        Dim strＳＱＬ文 As String = "SELECT NM FROM TENPO WHERE KAISYA = :KAISYA AND CD = :CD"
+        Dim objRow() As Object = mobjcommDB.pfcSQL_Row(mcnnMate, "SELECT NM FROM TENPO WHERE KAISYA = :KAISYA AND CD = :CD", "KAISYA", mintKAISYA, "CD", mintCD)
 
-        fncTENPO_Check = False
-        mstrTENPO_Name = ""
-        Try
-            With cmdTenpo
-                .CommandText = strＳＱＬ文
-                .Connection = mcnnMate
-                .Parameters.AddWithValue("KAISYA", mintKAISYA)
-                .Parameters.AddWithValue("CD", mintCD)
-            End With
-            rdrTenpo = cmdTenpo.ExecuteReader()
-            If rdrTenpo.Read() Then
-                mstrTENPO_Name = rdrTenpo.Item("NM").ToString
-                fncTENPO_Check = True
-            End If
-            rdrTenpo.Close()
-        Catch objException As Exception
-            mobjcommDB.psbログ出力ERR(gstrPGMID, strＳＱＬ文, objException)
-        End Try
+        mstrTENPO_Name = If(objRow Is Nothing, "", objRow(0).ToString)
+        Return objRow IsNot Nothing
 
     End Function
 
