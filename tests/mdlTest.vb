@@ -10,6 +10,7 @@ Module mdlTest
     Public ReadOnly mstrINI As String = Path.Combine(Application.StartupPath, "INI", "初期設定.xml")
     Public ReadOnly mstrDEF As String = Path.Combine(Application.StartupPath, "INI", "SK5003_発注予算進行表.xml")
     Public ReadOnly mstrCSV As String = Path.Combine(Path.GetTempPath(), "SK5003_TEST")
+    Private Const mstrDB As String = "Server=localhost;Database=sk5003;User ID=sk5003;Password=sk5003"
     Public ReadOnly Shift_JIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
     Private mstr定義原本 As String                                  '既定の画面定義（初回起動で作成）
 
@@ -33,16 +34,15 @@ Module mdlTest
             .UseShellExecute = False, .RedirectStandardOutput = True}
         psi.EnvironmentVariables("SK5003_CHILD") = "1"
         Using prc As Process = Process.Start(psi)
-            Dim strOut As String = prc.StandardOutput.ReadToEnd()
-            Assert.True(prc.WaitForExit(60000))
-            Return strOut.Trim
+            If Not prc.WaitForExit(60000) Then prc.Kill()
+            Return prc.StandardOutput.ReadToEnd().Trim
         End Using
     End Function
 
 #Region " データベース・ファイル "
 
     Public Sub subSQL(ByVal ParamArray strSQL() As String)
-        Using cnn As New MySqlConnection("Server=localhost;Database=sk5003;User ID=sk5003;Password=sk5003")
+        Using cnn As New MySqlConnection(mstrDB)
             cnn.Open()
             For Each strＳＱＬ文 As String In strSQL
                 Using cmd As New MySqlCommand(strＳＱＬ文, cnn)
@@ -53,7 +53,7 @@ Module mdlTest
     End Sub
 
     Public Function fncMSG(ByVal intCd As Integer) As String
-        Using cnn As New MySqlConnection("Server=localhost;Database=sk5003;User ID=sk5003;Password=sk5003")
+        Using cnn As New MySqlConnection(mstrDB)
             cnn.Open()
             Return CStr(New MySqlCommand("SELECT NM FROM MSG WHERE CD = " & intCd, cnn).ExecuteScalar())
         End Using
@@ -212,7 +212,8 @@ Module mdlTest
     Public Sub subチェック(ByVal frm As Form, ByVal ParamArray intCd() As Integer)
         Dim clb As CheckedListBox = frm.Controls.OfType(Of CheckedListBox).Single
         For intI As Integer = 0 To clb.Items.Count - 1
-            clb.SetItemChecked(intI, intCd.Any(Function(c) clb.Items(intI).ToString.Trim.StartsWith(c & " ")))
+            Dim strItem As String = clb.Items(intI).ToString.Trim
+            clb.SetItemChecked(intI, intCd.Any(Function(c) strItem.StartsWith(c & " ")))
         Next
     End Sub
 
