@@ -35,21 +35,12 @@ Public Class Frm選択
     ''' </summary>
     Protected Sub sub一覧_Set(ByVal cnnMate As OracleConnection, ByVal strSQL As String, ByVal ParamArray objPara() As Object)
 
-        Dim cmdList As New OracleCommand
         Dim rdrList As OracleDataReader
-
-        With cmdList
-            .Connection = cnnMate
-            .CommandText = strSQL
-            For intI As Integer = 0 To objPara.Length - 1 Step 2
-                .Parameters.AddWithValue(objPara(intI), objPara(intI + 1))
-            Next
-        End With
 
         mintCd.Clear()
         mblnSEL.Clear()
         clb一覧.Items.Clear()
-        rdrList = cmdList.ExecuteReader()
+        rdrList = gobjCommDB.pfcSQL_Command(cnnMate, strSQL, objPara).ExecuteReader()
         Do While rdrList.Read()
             mintCd.Add(rdrList.Item("CD"))
             mblnSEL.Add(True)

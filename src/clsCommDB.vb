@@ -133,19 +133,11 @@ Public Class clsCommDB
     ''' </summary>
     Public Function pfcSQL_Row(ByVal cnnMate As OracleConnection, ByVal strSQL As String, ByVal ParamArray objPara() As Object) As Object()
 
-        Dim cmdSQL As New OracleCommand
         Dim rdrSQL As OracleDataReader
 
         pfcSQL_Row = Nothing
         Try
-            With cmdSQL
-                .CommandText = strSQL
-                .Connection = cnnMate
-                For intI As Integer = 0 To objPara.Length - 1 Step 2
-                    .Parameters.AddWithValue(objPara(intI), objPara(intI + 1))
-                Next
-            End With
-            rdrSQL = cmdSQL.ExecuteReader()
+            rdrSQL = pfcSQL_Command(cnnMate, strSQL, objPara).ExecuteReader()
             If rdrSQL.Read() Then
                 ReDim pfcSQL_Row(rdrSQL.FieldCount - 1)
                 rdrSQL.GetValues(pfcSQL_Row)
@@ -154,6 +146,22 @@ Public Class clsCommDB
         Catch objException As Exception
             psbログ出力ERR(gstrPGMID, strSQL, objException)
         End Try
+
+    End Function
+
+    ''' <summary>
+    ''' パラメータ付きのコマンド（パラメータは 名前, 値, 名前, 値 …）
+    ''' </summary>
+    Public Function pfcSQL_Command(ByVal cnnMate As OracleConnection, ByVal strSQL As String, ByVal ParamArray objPara() As Object) As OracleCommand
+
+        pfcSQL_Command = New OracleCommand
+        With pfcSQL_Command
+            .CommandText = strSQL
+            .Connection = cnnMate
+            For intI As Integer = 0 To objPara.Length - 1 Step 2
+                .Parameters.AddWithValue(objPara(intI), objPara(intI + 1))
+            Next
+        End With
 
     End Function
 
