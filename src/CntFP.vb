@@ -70,8 +70,8 @@ Public Class CntFP
                 mlblMsg.Refresh()
             Case 6
                 'プログレスバー
-                mpgbBar.Maximum = Math.Max(mcntFPintPbar(0), 0)
-                mpgbBar.Value = Math.Min(Math.Max(mcntFPintPbar(1), 0), mpgbBar.Maximum)
+                mpgbBar.Maximum = mcntFPintPbar(0)
+                mpgbBar.Value = mcntFPintPbar(1)
                 mpgbBar.Refresh()
         End Select
 
