@@ -16,6 +16,7 @@ Public Class mFrmSK5003
     Private mdecRec_Cnt As Decimal = 0                              '書込レコード数
     Private mdecRec_Cnt_M As Decimal = 0              'スキャン数
     Private mdecRec_Cnt_T As Decimal = 0                         'cnt
+    Private mblnSQL_ERR As Boolean = False                       'ＳＱＬエラー
     Private mTxtBox As NnsTextBox.NnsTextBox                '呼出元テキストボックス
 
 
@@ -1295,13 +1296,14 @@ Public Class mFrmSK5003
             dtbTable.Clear()
             dtbTable.Load(rRecordset, LoadOption.OverwriteChanges)
 
-            ' Returns the row count: 0 for no data, and -1 after logging on any error. Callers
-            ' test for a value above 0, so a failed query is handled the same as an empty one.
+            ' Returns the row count: 0 for no data, and -1 after logging on any error. An error
+            ' also sets mblnSQL_ERR, so the run writes no CSV.
             Return dtbTable.Rows.Count
 
         Catch objException As Exception
 
             gobjCommDB.psbログ出力ERR(gstrPGMID, strSQL, Nothing)
+            mblnSQL_ERR = True
             Return -1
         End Try
 
@@ -1618,8 +1620,16 @@ Public Class mFrmSK5003
                         'プリント実行処理
                         Call subプリント実行処理()
 
-                        ' The CSV is written only if the run added at least one row to gdtbMain.
-                        If mdecRec_Cnt > Decimal.Zero Then
+                        ' The CSV is written only if no query failed and the run added at least
+                        ' one row to gdtbMain. After a failed query message 21 is shown.
+                        If mblnSQL_ERR Then
+                            With gobjCommDB
+                                If .FncGET_MSG(21, 21) = True Then
+                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                                End If
+                            End With
+                            .CntFP.cntsubFP_Disp(5)
+                        ElseIf mdecRec_Cnt > Decimal.Zero Then
                             subＣＳＶ書出処理()
                         Else
                             .CntFP.mcntFPstrMsg = ""
@@ -2149,6 +2159,7 @@ Public Class mFrmSK5003
             'メインテーブルＣＬＥＡＲ
             gdtbMain.Clear()
             mdecRec_Cnt = 0
+            mblnSQL_ERR = False
 
             With gFrmプリント範囲
                 'Ｗｈｅｒｅ
