@@ -171,7 +171,7 @@ Public Class mFrmSK5003
         '担当者
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者
         '複数起動
-        gintInt複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
+        gintIni複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
         'オラクル
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         'データ取込CSV処理
