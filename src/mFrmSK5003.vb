@@ -398,16 +398,16 @@ Public Class mFrmSK5003
             If .gudtラジオボックス項目Data(mintBox).mintFlag = 1 Then
                 ' In VB string comparison Nothing equals "", so an empty argument lands here and
                 ' selects option 6.
-                If gudtCommandData(1).mstrConnand = Nothing Then            'gudt商品グループCommandData
+                If gudtCommandData(1).mstrCommand = Nothing Then            'gudt商品グループCommandData
                     .gudtラジオボックス項目Data(mintBox).mblnchkNm6_Chk = True
                     'ラインCD 
-                ElseIf Not IsNumeric(gudtCommandData(1).mstrConnand) Then
+                ElseIf Not IsNumeric(gudtCommandData(1).mstrCommand) Then
                     .gudtラジオボックス項目Data(mintBox).mblnchkNm6_Chk = True
-                ElseIf CInt(gudtCommandData(1).mstrConnand) = 0 Then
+                ElseIf CInt(gudtCommandData(1).mstrCommand) = 0 Then
                     .gudtラジオボックス項目Data(mintBox).mblnchkNm6_Chk = True
                 Else
                     ' Values 1 to 5 select that option; 6 and any other number select option 6.
-                    Select Case CInt(gudtCommandData(1).mstrConnand)
+                    Select Case CInt(gudtCommandData(1).mstrCommand)
                         Case 1
                             .gudtラジオボックス項目Data(mintBox).mblnchkNm1_Chk = True
                         Case 2
@@ -602,15 +602,15 @@ Public Class mFrmSK5003
         For intI As Integer = 0 To strData.GetUpperBound(0)
             Select Case intI
                 Case 0
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case 1
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case 2
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case 3
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case 4
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
             End Select
         Next
 

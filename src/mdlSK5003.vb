@@ -63,7 +63,7 @@ Module mdlSK5003
 
     'コマンドライン
     Public Structure udtCommandData
-        Public mstrConnand As String
+        Public mstrCommand As String
     End Structure
 
     'チェックボックス・ラジオボックス定義
