@@ -1002,7 +1002,7 @@ Public Class mFrmSK5003
     End Sub
 
     Private Sub subＣＳＶ書出処理()
-        Dim strPDFFileName As String
+        Dim strCSVFileName As String
         Dim intStatus As Integer
 
         '指定ファイルを読み、データセットに格納
@@ -1027,7 +1027,7 @@ Public Class mFrmSK5003
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        strPDFFileName = gobjCommDB.mstrCSV_Write_File_Name
+        strCSVFileName = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
         ' Status 0 means written, 1 cancelled, 2 file exists, and anything else an error. Only 0
         ' goes on to write data.
