@@ -1867,12 +1867,12 @@ Public Class mFrmSK5003
 
             '品番
             If gudt項目Data(16).mintFlag = 1 Then
-                If CStr(gFrmプリント範囲.txt品番From.Text) = "" And CStr(gFrmプリント範囲.txt品番to.Text) >= "zzzzzzzzzzzzzzz" Then
+                If gFrmプリント範囲.txt品番From.Text = "" And gFrmプリント範囲.txt品番to.Text >= "zzzzzzzzzzzzzzz" Then
 
                 Else
                     .gPara基本(26).blnWhereFlag = True
-                    .gstrHINBANFrom = CStr(gFrmプリント範囲.txt品番From.Text)
-                    .gstrHINBANTo = CStr(gFrmプリント範囲.txt品番to.Text)
+                    .gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
+                    .gstrHINBANTo = gFrmプリント範囲.txt品番to.Text
                 End If
             End If
 
